@@ -154,7 +154,7 @@ Public Class cCommonDialogHelperSave
 
     Public Property ShowHelp() As Boolean
         Get
-            ShowHelp = m_SaveFileDialog.ShowHelp
+            Return m_SaveFileDialog.ShowHelp
         End Get
         Set(ByVal Value As Boolean)
             m_SaveFileDialog.ShowHelp = Value
